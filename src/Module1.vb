@@ -194,6 +194,7 @@ Module Module1
 
         If Left(Trim(strC), 5) = "case " Then
             blnIsCaseStatement = True
+            intOperatorPosition = intFindOperator(strC)
 
             Exit Sub
         End If
@@ -228,6 +229,7 @@ Module Module1
         If intPosition > 0 Then
             intPosition2 = InStr(intPosition + 1, strC, "|", CompareMethod.Text)
             If intPosition2 > 0 Then
+                blnHasIteratorSymbols = True
 
                 Exit Sub
             End If

@@ -71,6 +71,7 @@ Public Class frmDebuggifierLists
 					strarySelectedMethods(intSelectedIdx) = lstMethods.Items(intCounter - 1).ToString
 				End If
 			Next intCounter
+			blnMethodsHaveBeenSelected = True
 		End If
 		
 		' Breakpoints are picked from the same lstMethods list as methods.
@@ -84,6 +85,7 @@ Public Class frmDebuggifierLists
 					straryBreakpoints(intSelectedIdx) = lstMethods.Items(intCounter - 1).ToString
 				End If
 			Next intCounter
+			blnBreakpointsHaveBeenSelected = True
 		End If
 		Close()
 	End Sub
@@ -115,6 +117,7 @@ Public Class frmDebuggifierLists
 			blnConvert = True
 			lstAtVariables.Items.Clear()
 			lstMethods.Items.Clear()
+			lstModules.Items.Clear()
 			lstClasses.Items.Clear()
 			lstLocalVariables.Items.Clear()
 			lstBlocks.Items.Clear()
@@ -213,15 +216,14 @@ Public Class frmDebuggifierLists
 		strNewMethod = ""
 		
 		If Strings.Left(Trim(strThisLine), 4) = "def " Then
-			strA = Mid(strThisLine, 5)
+			strA = Mid(Trim(strThisLine), 5)
 			strOldMethod = strA
 			intPosition = InStr(strOldMethod, "(")
 			If intPosition > 0 Then
 				strOldMethod = Strings.Left(strOldMethod, intPosition - 1)
 			End If
 			
-			' With exactly four leading spaces (one tab), Mid from 5 still starts at "def ", so
-			' the prefix is kept rather than doubled.
+			' A name that itself starts with "def " keeps it rather than doubling it.
 			If InStr(Trim(strOldMethod), "def ") = 1 Then
 				strNewMethod = strOldMethod
 			Else
@@ -233,6 +235,7 @@ Public Class frmDebuggifierLists
 			' name/line N".
 			lstMethods.Items.Add(strClassDec & "/" & strNewMethod)
 			lstBlocks.Items.Add(strNewMethod & "/line " & Trim(Str(intThisLineNumber)))
+			intCurrentBlock = intCurrentBlock + 1
 		End If
 	End Sub
 

@@ -26,6 +26,8 @@ Partial Class frmDebuggifierMain
         Me.cmdBrowseOut = New System.Windows.Forms.Button
         Me.cmdExit = New System.Windows.Forms.Button
         Me.cmdDebuggify = New System.Windows.Forms.Button
+        Me.cmdMethods = New System.Windows.Forms.Button
+        Me.cmdBreakpoints = New System.Windows.Forms.Button
         Me.CommonDialog1 = New System.Windows.Forms.OpenFileDialog
         Me.lblLineCount = New System.Windows.Forms.Label
         Me.lblResults = New System.Windows.Forms.Label
@@ -115,6 +117,30 @@ Partial Class frmDebuggifierMain
         Me.cmdDebuggify.Text = "Debuggify"
         Me.cmdDebuggify.UseVisualStyleBackColor = False
         '
+        'cmdMethods
+        '
+        Me.cmdMethods.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdMethods.Font = New System.Drawing.Font("Microsoft Sans Serif", 13.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmdMethods.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.cmdMethods.Location = New System.Drawing.Point(393, 128)
+        Me.cmdMethods.Name = "cmdMethods"
+        Me.cmdMethods.Size = New System.Drawing.Size(114, 33)
+        Me.cmdMethods.TabIndex = 11
+        Me.cmdMethods.Text = "Methods..."
+        Me.cmdMethods.UseVisualStyleBackColor = False
+        '
+        'cmdBreakpoints
+        '
+        Me.cmdBreakpoints.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdBreakpoints.Font = New System.Drawing.Font("Microsoft Sans Serif", 13.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cmdBreakpoints.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.cmdBreakpoints.Location = New System.Drawing.Point(522, 128)
+        Me.cmdBreakpoints.Name = "cmdBreakpoints"
+        Me.cmdBreakpoints.Size = New System.Drawing.Size(145, 33)
+        Me.cmdBreakpoints.TabIndex = 12
+        Me.cmdBreakpoints.Text = "Breakpoints..."
+        Me.cmdBreakpoints.UseVisualStyleBackColor = False
+        '
         'lblLineCount
         '
         Me.lblLineCount.BackColor = System.Drawing.SystemColors.Control
@@ -171,6 +197,8 @@ Partial Class frmDebuggifierMain
         Me.Controls.Add(Me.cmdBrowseOut)
         Me.Controls.Add(Me.cmdExit)
         Me.Controls.Add(Me.cmdDebuggify)
+        Me.Controls.Add(Me.cmdMethods)
+        Me.Controls.Add(Me.cmdBreakpoints)
         Me.Controls.Add(Me.lblLineCount)
         Me.Controls.Add(Me.lblResults)
         Me.Controls.Add(Me.lblInfile)
@@ -190,6 +218,8 @@ Partial Class frmDebuggifierMain
     Friend WithEvents cmdBrowseOut As System.Windows.Forms.Button
     Friend WithEvents cmdExit As System.Windows.Forms.Button
     Friend WithEvents cmdDebuggify As System.Windows.Forms.Button
+    Friend WithEvents cmdMethods As System.Windows.Forms.Button
+    Friend WithEvents cmdBreakpoints As System.Windows.Forms.Button
     Friend WithEvents CommonDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents lblLineCount As System.Windows.Forms.Label
     Friend WithEvents lblResults As System.Windows.Forms.Label

@@ -182,6 +182,7 @@ Public Class frmDebuggifierMain
         FF1 = intOutFileNumber
         PrintLine(FF1, "require " & strQ & "Debuggifier.rb" & strQ)
         lngLinesOutput = lngLinesOutput + 1
+        lngTargetFileLineNumber = lngTargetFileLineNumber + 1
     End Sub
 
     ' Do any processing linked to just this line of program source.
@@ -757,6 +758,7 @@ exit_ProcInit:
                 'from strMakeMyPrint; single or first only not multiple value
                 strShowLHS = straryLHSVarEval(1)
             Else
+                strShowLHS = ""
                 istop = 2
             End If
             If intOperatorPosition > 0 Then
@@ -808,6 +810,16 @@ exit_ProcInit:
         If Microsoft.VisualBasic.Left(strFixedupLine, 6) = "return" Then blnSkipThis = True 'Dec, 2011
         Return blnSkipThis
     End Function
+
+    Private Sub cmdMethods_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdMethods.Click
+        strTypeToSelect = "Methods"
+        frmDebuggifierLists.ShowDialog()
+    End Sub
+
+    Private Sub cmdBreakpoints_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBreakpoints.Click
+        strTypeToSelect = "Breakpoints"
+        frmDebuggifierLists.ShowDialog()
+    End Sub
 
     Private Sub cmdDebuggify_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdDebuggify.Click
         blnDeleteOld = False
@@ -1026,7 +1038,7 @@ errorhandler2:
             ShowInputLineCounts()
         Else
             Call MsgBox("file not found, not changed", MsgBoxStyle.Exclamation, My.Application.Info.Title)
-            txtInfile.Text = strFilenameOut
+            txtInfile.Text = strFilename
         End If
     End Sub
 
