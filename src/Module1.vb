@@ -92,7 +92,7 @@ Module Module1
         ' strClassDec to Foo.
         If Left(Trim(strX), 6) = "class " Then
             blnThisLineIsClassDeclaration = True
-            strStringTotrim = Mid(strX, 7)
+            strStringTotrim = Mid(Trim(strX), 7)
             GetEndOfElement(strStringTotrim)
             strClassDec = Left(strStringTotrim, intEndOfElement)
 
@@ -138,7 +138,7 @@ Module Module1
         ' The keyword must be followed by a space or an opening parenthesis, so a name that only
         ' begins with if does not qualify without the warning.
         If Left(Trim(strC), 2) = "if" Then
-            strX = Mid(strC, 3)
+            strX = Mid(Trim(strC), 3)
             If Left(strX, 1) = " " Then
                 blnIsIfStatement = True
             End If
@@ -163,7 +163,7 @@ Module Module1
         End If
 
         If Left(Trim(strC), 5) = "elsif" Then
-            strX = Mid(strC, 6)
+            strX = Mid(Trim(strC), 6)
             If Left(strX, 1) = " " Then
                 blnIsIfStatement = True
             End If
@@ -208,7 +208,7 @@ Module Module1
             intPosition2 = InStr(Trim(strC), "/")
             If intPosition2 = intPosition - 1 Then
                 strClassFound = Left(Trim(strC), intPosition2)
-                strMethodFound = Right(Trim(strC), (intPosition + 4))
+                strMethodFound = Mid(Trim(strC), intPosition + 4)
                 blnIsMethodDefinition = True
             End If
         End If
@@ -360,6 +360,11 @@ Module Module1
         ' The identifier ran to the end of the string, so nothing is left to scan.
         If intStartPos > 0 And intEndPos = 0 Then
             strNexVar = Mid(strX, intStartPos)
+            Dim lngIdx As Short
+            FindInMethListbox(strNexVar, lngIdx)
+            If lngIdx <> -1 Then
+                GoTo Abort_Getnext
+            End If
             strX = ""
         End If
         If intStartPos < 1 Then
@@ -745,7 +750,7 @@ ErrorExit:
         Else
             Exit Function
         End If
-        blnIsLineContinued = False
+        blnIsLineContinued = True
     End Function
 
     ''' <summary>
@@ -863,6 +868,7 @@ ErrorExit:
             End If
         Next intPos
         If intPeriodCount > 1 Then Exit Function
+        Exit Function
 NumberFound:
         blnHasLeadingNumber = True
     End Function

@@ -249,7 +249,7 @@ Public Class frmDebuggifierLists
 		
 		If Strings.Left(Trim(strThisLine), 7) = "module " Then
 			blnThisLineIsModuleDeclaration = True
-			strName = Mid(strThisLine, 8)
+			strName = Mid(Trim(strThisLine), 8)
 			GetEndOfElement(strName)
 			strB = Strings.Left(strName, intEndOfElement)
 		Else
@@ -497,8 +497,8 @@ Public Class frmDebuggifierLists
 					strSelArray = lstMethods.Items.Item(intCount - 1).ToString
 					' The saved array and the list are walked in step. An entry matches only in
 					' the same relative order, which holds because the entries were saved in list
-					' order.
-					If strSelArray = strarySelectedMethods(intIdx) Then
+					' order, and only up to the count of the last Select.
+					If intIdx <= intMethodsSelectedCount AndAlso strSelArray = strarySelectedMethods(intIdx) Then
 						lstMethods.SetSelected(intCount - 1, True)
 						intIdx = intIdx + 1
 					Else
@@ -514,7 +514,7 @@ Public Class frmDebuggifierLists
 				Dim VBto1 As Short = lstMethods.Items.Count
 				For intCount = 1 To VBto1
 					strSelArray = lstMethods.Items.Item(intCount - 1).ToString
-					If strSelArray = straryBreakpoints(intIdx) Then
+					If intIdx <= intBreakpointsCount AndAlso strSelArray = straryBreakpoints(intIdx) Then
 						lstMethods.SetSelected(intCount - 1, True)
 						intIdx = intIdx + 1
 					Else

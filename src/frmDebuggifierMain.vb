@@ -344,10 +344,10 @@ Public Class frmDebuggifierMain
         intX += 1 : straryOperators(intX) = ".equal"
         intX += 1 : straryOperators(intX) = "+="
         intX += 1 : straryOperators(intX) = "-="
-        intX += 1 : straryOperators(intX) = "*="
-        intX += 1 : straryOperators(intX) = "/=="
-        intX += 1 : straryOperators(intX) = "%="
         intX += 1 : straryOperators(intX) = "**="
+        intX += 1 : straryOperators(intX) = "*="
+        intX += 1 : straryOperators(intX) = "/="
+        intX += 1 : straryOperators(intX) = "%="
         intX += 1 : straryOperators(intX) = "<=>"
         intX += 1 : straryOperators(intX) = ">="
         intX += 1 : straryOperators(intX) = "<="
@@ -718,7 +718,7 @@ exit_ProcInit:
             'from strMakeMyPrint; single or first only not multiple value
             strShowLHS = straryLHSVarEval(1)
 
-            strShowMID = Microsoft.VisualBasic.Left(strFixedupLine, intTernary3 - intTernary2)
+            strShowMID = Mid(strFixedupLine, intTernary2 + 1, intTernary3 - intTernary2 - 1)
             strShowMID = strMakeMyPrint(strShowMID, "? ", "M")
             'from strMakeMyPrint; single or first only not multiple value
             strShowMID = straryMIDVarEval(1)
@@ -788,8 +788,8 @@ exit_ProcInit:
             blnStartPrintingNewInfo = True
             blnInsertBreakpoint = False
         Else
-            ' Nothing in this form clears blnNoDebugMethod before the next ProcInit. Once it is
-            ' set, PrintIt writes no trace lines for the rest of the run.
+            ' FindStatementType clears blnNoDebugMethod again when it reads the next def line
+            ' that is traced.
             blnNoDebugMethod = True
         End If
 

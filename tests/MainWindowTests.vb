@@ -141,6 +141,7 @@ Public Class MainWindowTests
             "    end",
             "    case p > q",
             "    end",
+            "    t = p ? q : q ? p : 0",
             "    r = 1",
             "    case q",
             "    end",
@@ -154,6 +155,7 @@ Public Class MainWindowTests
         Assert.Contains("'elsif p == q'" & vbLf & "'             IF LHS ' , p,'p'" & vbLf & "'             IF RHS ' , q,'q'", strOut)
         Assert.Contains("'while p < q'" & vbLf & "'             WHILE LHS ' , p,'p'" & vbLf & "'             WHILE RHS ' , q,'q'", strOut)
         Assert.Contains("'case p > q'" & vbLf & "'             CASE LHS ' , p,'p'" & vbLf & "'             CASE RHS ' , q,'q'" & vbLf & "    case p > q", strOut)
+        Assert.Contains("?  MIDDLE ' , q,'q'" & vbLf & "'             ?  MIDDLE ' , p,'p'", strOut)
         ' A case line without an operator gets no value line left over from the line before.
         Assert.Contains("'case q'" & vbLf & "    case q", strOut)
     End Sub

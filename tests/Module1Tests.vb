@@ -42,6 +42,7 @@ Public Class Module1Tests
         FindTypeOf("Shape/def area(w)")
         Assert.True(blnIsMethodDefinition)
         Assert.Equal("Shape/", strClassFound)
+        Assert.Equal("area(w)", strMethodFound)
         FindTypeOf("x = 1", "#nodebugplease")
         Assert.True(blnNoDebugMethod)
         Assert.False(blnIsAssignmentStatement)
@@ -55,10 +56,20 @@ Public Class Module1Tests
 
     <Fact>
     Public Sub FindStatementType_WarnsOfASuspiciousIf()
-        Dim lstSeen As List(Of String) = Dialogs(Sub() FindTypeOf("ifx > 1"))
+        Dim lstSeen As List(Of String) = Dialogs(Sub()
+                                                     FindTypeOf("  if a > b")
+                                                     FindTypeOf("  elsif (a == b)")
+                                                     FindTypeOf("ifx > 1")
+                                                 End Sub)
 
         Assert.Equal({"ERROR-IF STATEMENT LOOKS SUSPICIOUS IN " & vbCrLf & "ifx > 1"}, lstSeen)
         Assert.True(blnIsIfStatement)
+    End Sub
+
+    <Fact>
+    Public Sub blnIsLineContinued_TellsAContinuedLine()
+        Assert.True(blnIsLineContinued("total = a +"))
+        Assert.False(blnIsLineContinued("total = a"))
     End Sub
 
     <Fact>
