@@ -278,10 +278,6 @@ Module Module1
         Dim intEndPos As Short
         Dim intPos As Short
         Dim strC As String = ""
-        Dim strPreviousC As String = ""
-
-        Dim strXoriginal As String = ""
-        strXoriginal = strX
 
         blnIswithinvariable = False
         strNexVar = ""
@@ -292,7 +288,6 @@ Module Module1
             GoTo FixAndExit
         End If
 
-        strPreviousC = ";"
         Dim blnVarFound As Boolean
         intStartPos = 0
         intEndPos = 0
@@ -354,8 +349,6 @@ Module Module1
                     GoTo FixAndExit
                 End If
             End If
-
-            strPreviousC = strC
         Next intPos
         ' The identifier ran to the end of the string, so nothing is left to scan.
         If intStartPos > 0 And intEndPos = 0 Then
@@ -450,7 +443,6 @@ Abort_Getnext:
         Dim intEndPos As Short
         Dim intPos As Short
         Dim strC As String = ""
-        Dim strPrevC As String = ""
         Dim blnValidVarChar As Boolean
         intEndOfElement = 999
 
@@ -681,7 +673,6 @@ Abort_Getnext:
     Sub ReadFileIntoMemory(ByVal strReadFileName As String)
 
         Dim strThisLine As String = ""
-        Dim strCurrentLine As String = ""
         Dim blnUseNextLine As Boolean
 
         lngDebugLinesInSourceFile = 0
@@ -909,7 +900,6 @@ NumberFound:
         Dim intStart As Short
         Dim intPosn As Short
         Dim intCharLen As Short
-        Dim strPosn As String = ""
         Dim strToStrip As String = ""
 
         strRemoveLastOccurenceOf = StringToStrip
@@ -952,7 +942,7 @@ NumberFound:
     ''' </summary>
     Sub FindInMethListbox(ByVal strLookFor As String, ByRef intIdx As Short)
         Dim intCycle As Short, intLast As Short
-        Dim strItem As String = "", strX3 As String = ""
+        Dim strItem As String = ""
         Dim strClassX As String = ""
 
         intLast = frmDebuggifierLists.lstMethods.Items.Count

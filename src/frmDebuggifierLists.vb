@@ -62,8 +62,7 @@ Public Class frmDebuggifierLists
 		If strTypeToSelect = "Methods" Then
 			intMethodsSelectedCount = lstMethods.SelectedItems.Count
 			intSelectedIdx = 0
-			Dim VBto1 As Short = lstMethods.Items.Count
-			For intCounter = 1 To VBto1
+			For intCounter = 1 To lstMethods.Items.Count
 				If lstMethods.GetSelected(intCounter - 1) = True Then
 					intSelectedIdx = intSelectedIdx + 1
 					' The arrays are filled from index 1, in the list's sorted order, up to the
@@ -78,8 +77,7 @@ Public Class frmDebuggifierLists
 		If strTypeToSelect = "Breakpoints" Then
 			intBreakpointsCount = lstMethods.SelectedItems.Count
 			intSelectedIdx = 0
-			Dim VBto1 As Short = lstMethods.Items.Count
-			For intCounter = 1 To VBto1
+			For intCounter = 1 To lstMethods.Items.Count
 				If lstMethods.GetSelected(intCounter - 1) = True Then
 					intSelectedIdx = intSelectedIdx + 1
 					straryBreakpoints(intSelectedIdx) = lstMethods.Items(intCounter - 1).ToString
@@ -95,15 +93,6 @@ Public Class frmDebuggifierLists
 	''' </summary>
 	Private Sub ProcessThisFile2()
 		Dim intCount As Short
-		
-		Dim strNextLine As String
-
-		Dim strNow As String
-		Dim strNext As String
-		
-		
-		strNow = ""
-		strNext = ""
 		
 		intSituation = 1
 		ShowHourglass()
@@ -127,9 +116,8 @@ Public Class frmDebuggifierLists
 			intVariableNumber = 0
 			intCurrentBlock = 0
 			intCurrentSubblock = 0
-			' A line count over 32767 overflows this Short.
-			Dim VBto1 As Short = lngSourcefileLinecount
-			For intCount = 1 To VBto1
+			' intCount is Short, so a line count over 32767 overflows it.
+			For intCount = 1 To lngSourcefileLinecount
 				intThisLineNumber = intCount
 				StripListInfoFromThisLine(intCount)
 			Next intCount
@@ -263,10 +251,6 @@ Public Class frmDebuggifierLists
 	''' </summary>
 	Private Function blnThisLineIsNewBraceDeclaration() As Boolean
 		Dim intA As Short
-		Dim strName As String
-
-		strName = ""
-		
 		
 		intA = InStr(Trim(strThisLine), "{")
 		If intA > 0 Then
@@ -293,14 +277,12 @@ Public Class frmDebuggifierLists
 		Dim intCount As Short
 		
 		Dim intWhereGoesNext As Short
-		Dim strOriginalLine As String
 		
 		Dim strTrimmedName As String
 		
 
 		Dim strFirstLetter As String
 
-		strOriginalLine = ""
 		strTrimmedName = ""
 		strFirstLetter = ""
 		
@@ -311,8 +293,6 @@ Public Class frmDebuggifierLists
 				MsgBox("ENDLESS LOOP 1", MsgBoxStyle.Critical, strAppTitle)
 				mStop()
 			End If
-			
-			strOriginalLine = strThisLine
 			
 			intWhereGoesNext = InStr(strThisLine, "@")
 			strB = RightOfCharacter(strThisLine, "@", False)
@@ -492,8 +472,7 @@ Public Class frmDebuggifierLists
 		If blnMethodsHaveBeenSelected Then
 			If strTypeToSelect = "Methods" Then
 				intIdx = 1
-				Dim VBto1 As Short = lstMethods.Items.Count
-				For intCount = 1 To VBto1
+				For intCount = 1 To lstMethods.Items.Count
 					strSelArray = lstMethods.Items.Item(intCount - 1).ToString
 					' The saved array and the list are walked in step. An entry matches only in
 					' the same relative order, which holds because the entries were saved in list
@@ -511,8 +490,7 @@ Public Class frmDebuggifierLists
 		If blnBreakpointsHaveBeenSelected Then
 			If strTypeToSelect = "Breakpoints" Then
 				intIdx = 1
-				Dim VBto1 As Short = lstMethods.Items.Count
-				For intCount = 1 To VBto1
+				For intCount = 1 To lstMethods.Items.Count
 					strSelArray = lstMethods.Items.Item(intCount - 1).ToString
 					If intIdx <= intBreakpointsCount AndAlso strSelArray = straryBreakpoints(intIdx) Then
 						lstMethods.SetSelected(intCount - 1, True)

@@ -132,7 +132,6 @@ Public Class frmDebuggifierMain
 
     Private Sub ProcessThisFile1()
         Dim intLineLoop As Short
-        Dim FF1 As Integer
 
         Call ProcInit()
         If intErrCode = 0 Then
@@ -157,8 +156,7 @@ Public Class frmDebuggifierMain
                 Call PrintIt()
             Next intLineLoop
 
-            FF1 = intOutFileNumber
-            FileClose(FF1)
+            FileClose(intOutFileNumber)
             ShowNormalPointer()
             lblResults.Visible = True
             ShowOutputLineCounts()
@@ -171,16 +169,13 @@ Public Class frmDebuggifierMain
             End If
             Call MsgBox("Done", MsgBoxStyle.Information, "Done")
         Else
-            FF1 = intOutFileNumber
-            FileClose(FF1)
+            FileClose(intOutFileNumber)
             ShowNormalPointer()
         End If
     End Sub
 
     Private Sub InsertDebuggifierMethods()
-        Dim FF1 As Short
-        FF1 = intOutFileNumber
-        PrintLine(FF1, "require " & strQ & "Debuggifier.rb" & strQ)
+        PrintLine(intOutFileNumber, "require " & strQ & "Debuggifier.rb" & strQ)
         lngLinesOutput = lngLinesOutput + 1
         lngTargetFileLineNumber = lngTargetFileLineNumber + 1
     End Sub
@@ -292,7 +287,6 @@ Public Class frmDebuggifierMain
     ''' succeeds.
     ''' </summary>
     Private Sub ProcInit()
-        Dim FF1 As Short
         Dim intX As Short
         Dim strY As String = ""
         blnDBMethodWritten = False
@@ -300,8 +294,6 @@ Public Class frmDebuggifierMain
         blnInsertBreakpoint = False
         blnNoDebugMethod = False
         intErrCode = 22 'illegal function call
-
-        strY = strPrintDebugMethod
 
         blnStartPrintingNewInfo = False
         Call ShowHourglass()
@@ -326,10 +318,9 @@ Public Class frmDebuggifierMain
         ' readable when the user accepts the same name for both files.
         ReadFileIntoMemory(strFilename)
         strY = Dir(strFilenameOut)
-        FF1 = intOutFileNumber
         ' File number 3 is closed before Kill so that a handle left by an earlier run does not
         ' keep the target locked.
-        FileClose(FF1)
+        FileClose(intOutFileNumber)
 
         If strY <> "" Then Kill(strFilenameOut)
         FileOpen(intOutFileNumber, strFilenameOut, OpenMode.Output, OpenAccess.Default)
@@ -492,7 +483,6 @@ exit_ProcInit:
     'Remember, this sub is called while processing each line of ruby code sequentially.
     '   Prints the statement followed by the evaluation of its variables.
     Private Function strMakeMyPrint(ByRef strX As String, ByVal strAbbr As String, ByVal strLRM As String) As String
-        Dim strBreakParen As String = ""
         Dim strMyMisc As String = ""
 
         ' Prefix for every value line: 32 spaces, the print call, and an opening quote followed by
@@ -580,7 +570,6 @@ exit_ProcInit:
         Dim blnIsNumeric As Boolean
         Dim strReturn As String = ""
         Dim strVariable1 As String = ""
-        Dim strVariable2 As String = ""
         Dim strOriginalStringX As String = ""
         Dim intArgCount As Short = 0
 
@@ -656,7 +645,6 @@ exit_ProcInit:
 
     Private Sub ProcessStatementType()
         Dim intx As Short
-        Dim strTempVar1 As String = ""
 
         ' The LHS value has to be gotten first since it is saved in a global variable, strShowLHS.
 
