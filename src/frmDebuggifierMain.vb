@@ -242,7 +242,7 @@ Public Class frmDebuggifierMain
 
             blnSkipThis = False
 
-            '#### 3.5  FIND EXISTING DEBUG LINES; THEY ARE DELETED WHEN UNDEBUGGIFYING
+            ' FIND EXISTING DEBUG LINES; THEY ARE DELETED WHEN UNDEBUGGIFYING
             intPosition = InStr(strThisLine, "  Debuggifier.dfr")
             If intPosition > 0 Then Call UndebuggifyThisLineMaybe()
             ' The require line that was inserted earlier counts as a debug line as well. It has no
@@ -305,7 +305,7 @@ Public Class frmDebuggifierMain
 
         If UCase(strFilename) = UCase(strFilenameOut) Then
             istop = MsgBox("SOURCE AND OUTPUT FILES HAVE THE SAME NAME, PROCEED?", MsgBoxStyle.YesNoCancel, strAppTitle)
-            If istop <> 6 Then GoTo exit_ProcInit
+            If istop <> MsgBoxResult.Yes Then GoTo exit_ProcInit
         End If
         strA = UCase(Dir(strFilename))
         If strA = "" Then
