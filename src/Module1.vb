@@ -255,7 +255,7 @@ Module Module1
         Dim intPos As Short
         For intCycle = 1 To intOperatorCount
             strOper = straryOperators(intCycle)
-            intPos = InStr(strC, strOper)
+            intPos = InStr(strX, strOper)
             If intPos > 0 Then
                 intOperatorPosition = intPos
                 intOperatorLength = Len(strOper)
@@ -271,7 +271,7 @@ Module Module1
     ''' leaves an empty string. Both outputs come back empty when the scan meets : . quotes [ ] or
     ''' ~, or a name of a method of the current class.
     ''' </summary>
-    Public Sub FindNextVariable(ByRef strX As String, ByRef strNexVar As String)
+    Public Sub FindNextVariable(ByRef strX As String, ByRef strNextVar As String)
 
         Dim blnIswithinvariable As Boolean
         Dim intStartPos As Short
@@ -280,7 +280,7 @@ Module Module1
         Dim strC As String = ""
 
         blnIswithinvariable = False
-        strNexVar = ""
+        strNextVar = ""
 
         Dim intLenX As Short
         intLenX = Len(strX)
@@ -337,10 +337,10 @@ Module Module1
                         GoTo Abort_Getnext
                     End If
 
-                    strNexVar = Mid(strX, intStartPos, intEndPos - intStartPos + 1)
-                    Dim lngIdx As Short
-                    FindInMethListbox(strNexVar, lngIdx)
-                    If lngIdx <> -1 Then
+                    strNextVar = Mid(strX, intStartPos, intEndPos - intStartPos + 1)
+                    Dim intIdx As Short
+                    FindInMethListbox(strNextVar, intIdx)
+                    If intIdx <> -1 Then
                         GoTo Abort_Getnext
                     End If
 
@@ -352,17 +352,17 @@ Module Module1
         Next intPos
         ' The identifier ran to the end of the string, so nothing is left to scan.
         If intStartPos > 0 And intEndPos = 0 Then
-            strNexVar = Mid(strX, intStartPos)
-            Dim lngIdx As Short
-            FindInMethListbox(strNexVar, lngIdx)
-            If lngIdx <> -1 Then
+            strNextVar = Mid(strX, intStartPos)
+            Dim intIdx As Short
+            FindInMethListbox(strNextVar, intIdx)
+            If intIdx <> -1 Then
                 GoTo Abort_Getnext
             End If
             strX = ""
         End If
         If intStartPos < 1 Then
             strX = ""
-            strNexVar = ""
+            strNextVar = ""
         End If
 
 FixAndExit:
@@ -370,18 +370,18 @@ FixAndExit:
         intLocVarStartsAtChar = intStartPos
         If blnVarFound Then
             intLocVarStartsAtChar = 0
-            strNexVar = ""
+            strNextVar = ""
         End If
 
-        strNexVar = strRemoveLeading(strNexVar, "[")
-        strNexVar = strRemoveLeading(strNexVar, "]")
-        strNexVar = strRemoveLeading(strNexVar, ",")
-        strNexVar = strRemoveTrailing(strNexVar, "[")
-        strNexVar = strRemoveTrailing(strNexVar, ",")
+        strNextVar = strRemoveLeading(strNextVar, "[")
+        strNextVar = strRemoveLeading(strNextVar, "]")
+        strNextVar = strRemoveLeading(strNextVar, ",")
+        strNextVar = strRemoveTrailing(strNextVar, "[")
+        strNextVar = strRemoveTrailing(strNextVar, ",")
         Exit Sub
 Abort_Getnext:
         strX = ""
-        strNexVar = ""
+        strNextVar = ""
     End Sub
 
     ''' <summary>

@@ -32,7 +32,7 @@ Partial Class frmDebuggifierMain
         Me.lblLineCount = New System.Windows.Forms.Label
         Me.lblResults = New System.Windows.Forms.Label
         Me.lblInfile = New System.Windows.Forms.Label
-        Me.Label3 = New System.Windows.Forms.Label
+        Me.lblOutfile = New System.Windows.Forms.Label
         Me.SuspendLayout()
         '
         'cmdUndebuggify
@@ -175,16 +175,16 @@ Partial Class frmDebuggifierMain
         Me.lblInfile.TabIndex = 8
         Me.lblInfile.Text = "Source file name"
         '
-        'Label3
+        'lblOutfile
         '
-        Me.Label3.BackColor = System.Drawing.SystemColors.Control
-        Me.Label3.Font = New System.Drawing.Font("Microsoft Sans Serif", 13.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label3.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Label3.Location = New System.Drawing.Point(16, 65)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(155, 25)
-        Me.Label3.TabIndex = 7
-        Me.Label3.Text = "Target file name"
+        Me.lblOutfile.BackColor = System.Drawing.SystemColors.Control
+        Me.lblOutfile.Font = New System.Drawing.Font("Microsoft Sans Serif", 13.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblOutfile.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.lblOutfile.Location = New System.Drawing.Point(16, 65)
+        Me.lblOutfile.Name = "lblOutfile"
+        Me.lblOutfile.Size = New System.Drawing.Size(155, 25)
+        Me.lblOutfile.TabIndex = 7
+        Me.lblOutfile.Text = "Target file name"
         '
         'frmDebuggifierMain
         '
@@ -202,7 +202,7 @@ Partial Class frmDebuggifierMain
         Me.Controls.Add(Me.lblLineCount)
         Me.Controls.Add(Me.lblResults)
         Me.Controls.Add(Me.lblInfile)
-        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.lblOutfile)
         Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 13.5!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Name = "frmDebuggifierMain"
@@ -224,6 +224,6 @@ Partial Class frmDebuggifierMain
     Friend WithEvents lblLineCount As System.Windows.Forms.Label
     Friend WithEvents lblResults As System.Windows.Forms.Label
     Friend WithEvents lblInfile As System.Windows.Forms.Label
-    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents lblOutfile As System.Windows.Forms.Label
 
 End Class

@@ -496,13 +496,10 @@ exit_ProcInit:
     End Function
 
     ' Will strip any braces to extract the body of the expression in #{}
-    Private Function strStripBracedExpression(ByRef strX As String) As Object
+    Private Function strStripBracedExpression(ByRef strX As String) As String
         Dim intx As Short
         Dim inty As Short
-        Dim intz As Short
-        Dim strLeft As String = ""
-        Dim strRight As String = ""
-        Dim strReturn As Object = ""
+        Dim strReturn As String = ""
 
         If blnIsAssignmentStatement = False Then
             strStripBracedExpression = strReturn
@@ -512,9 +509,6 @@ exit_ProcInit:
         If intx > 0 Then
             'Basic strategy; extracts the string value
             inty = InStr(strX, "}")
-            intz = InStr(strX, "=")
-            strLeft = Microsoft.VisualBasic.Left(strX, intz - 1)
-            strRight = Mid(strX, intz + 1)
             strX = Trim(Mid(strX, intx + 2, inty - intx - 2))
             If Microsoft.VisualBasic.Left(strX, 1) = "(" AndAlso Microsoft.VisualBasic.Right(strX, 1) = ")" Then
                 strX = Mid(strX, 2, Len(strX) - 2)
